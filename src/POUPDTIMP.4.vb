@@ -22,6 +22,9 @@ Partial Public Class POUpdtIMP
     ''' </summary>
     Dim CurRec As VariantType
     Dim AddMode As VariantType
+    Dim ActiInit As VariantType
+    Dim AlowAdd, AlowEdt, AlowDel, AlowPrnt As Boolean
+    Dim mCurrDate As Date
     Dim mQuery As String
     ''' <summary>
     ''' Store code written into the locacode cell of every row added by BAdd_Click.

@@ -71,7 +71,7 @@ Partial Public Class POUpdtIMP
                 If UCase(DataGridView1.Columns(.CurrentCell.ColumnIndex).Name) = "LOCACODE" Then
                     ' Typing "?" in the cell opens the same lookup as the help key, and the chosen
                     ' code is then validated below.
-                    If DataGridView1.CurrentRow.Cells("locacode").Value = "?" Then
+                    If DataGridView1.CurrentRow.Cells("locacode").Value & "" = "?" Then
                         DataGridView1.CurrentRow.Cells("locacode").Value = HelpShow("locacode", Me.Name, "", "locacode", Val(brancode.Text), "")
                     End If
                     mQuery = "Select * from icloca" & sYearTag & " "
@@ -328,7 +328,7 @@ Partial Public Class POUpdtIMP
                 ElseIf UCase(DataGridView1.Columns(.CurrentCell.ColumnIndex).Name) = "QTY" Then
                     ' A negative quantity leaves the sub here, before qtyc, qtyp, the amounts or
                     ' the totals are touched.
-                    If Val(DataGridView1.CurrentRow.Cells(6).Value) < 0 Then
+                    If Val(DataGridView1.CurrentRow.Cells("qty").Value) < 0 Then
                         mErrMessage = "Negative Quantity is not allowed!"
                         .CurrentCell.Selected = True
                         Beep()
