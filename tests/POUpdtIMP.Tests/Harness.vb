@@ -52,8 +52,9 @@ Friend Module Harness
         End Using
     End Sub
 
-    Friend Function Query(ByVal sql As String) As DataTable
-        Return MODDLL.getdata(dsnCompType, dsnCompStr, sql)
+    ''' <summary>The rows that the query returns, each as its values joined by "|".</summary>
+    Friend Function Rows(ByVal sql As String) As String()
+        Return MODDLL.getdata(dsnCompType, dsnCompStr, sql).Rows.Cast(Of DataRow)().Select(Function(r) String.Join("|", r.ItemArray)).ToArray()
     End Function
 
     Friend Function Scalar(ByVal sql As String) As String

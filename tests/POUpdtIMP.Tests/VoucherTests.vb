@@ -22,12 +22,12 @@ Public Class VoucherTests
         Assert.Empty(Save(screen))
         Assert.Equal(FirstNumber, screen.vochno.Text)
         Assert.True(screen.cmdEdt.Enabled)
-        Assert.Equal("S001|Supplier One|3.750000", String.Join("|", Query("select corrcode, corrdesc, exrate from glmast").Rows(0).ItemArray))
+        Assert.Equal("S001|Supplier One|3.750000", Rows("select corrcode, corrdesc, exrate from glmast")(0))
         ' The rounding statements (SQL Server's isnull) ran: the line is whole and amtbcomm2 is set.
-        Assert.Equal("TILE1|750.0000|100.0000|850.0000|850.0000", String.Join("|", Query("select itemcode, amount, othramnt, netamnt, amtbcomm2 from ictran").Rows(0).ItemArray))
-        Assert.Equal("5101|100.0000", String.Join("|", Query("select acctcode, amount from ictranaccts").Rows(0).ItemArray))
+        Assert.Equal("TILE1|750.0000|100.0000|850.0000|850.0000", Rows("select itemcode, amount, othramnt, netamnt, amtbcomm2 from ictran")(0))
+        Assert.Equal("5101|100.0000", Rows("select acctcode, amount from ictranaccts")(0))
         Assert.Equal({"1301|850.0000|0.0000", "S001|0.0000|750.0000", "5101|0.0000|100.0000"},
-                     Query("select acctcode, dramount, cramount from gltran order by tranno").Rows.Cast(Of DataRow)().Select(Function(r) String.Join("|", r.ItemArray)))
+                     Rows("select acctcode, dramount, cramount from gltran order by tranno"))
         screen.Close()
     End Sub
 
@@ -101,7 +101,7 @@ Public Class VoucherTests
         Assert.Empty(Save(screen))
         Assert.Equal("1", Scalar("select count(*) from ictran"))
         Assert.Equal({"1301|1600.0000|0.0000", "S001|0.0000|1500.0000", "5101|0.0000|100.0000"},
-                     Query("select acctcode, dramount, cramount from gltran order by tranno").Rows.Cast(Of DataRow)().Select(Function(r) String.Join("|", r.ItemArray)))
+                     Rows("select acctcode, dramount, cramount from gltran order by tranno"))
         screen.Close()
     End Sub
 
