@@ -234,6 +234,8 @@ Partial Public Class POUpdtIMP
             builder.Append(dtTable.Rows(iRow).Item("itemdesc"))
             builder.Append(dtTable.Rows(iRow).Item("itembrand"))
             builder.Append("</td>")
+            ' The Picture column has no image to show: its cell stays empty.
+            builder.Append("<td align='left' valign='top' style='border: solid 1px blue;'></td>")
 
             builder.Append("<td align='right' valign='top' style='border: solid 1px blue;'>")
             builder.Append(dtTable.Rows(iRow).Item("qty"))

@@ -14,6 +14,9 @@ Public Class ReportTests
         For Each part As String In {"Demo Trading Co.", "S001", "Supplier One", "IMP - " & FirstNumber, "TILE1", "Floor Tile", "BOX1", "Sub Total : </td><td align='right' valign='top' style='border: solid 1px blue;'>1650<"}
             Assert.Contains(part, html)
         Next
+        ' Every row of the item table has a cell under each of the nine headings.
+        Dim table As String = html.Split({"<table "}, StringSplitOptions.None)(2)
+        Assert.All(table.Split({"</tr>"}, StringSplitOptions.RemoveEmptyEntries).Take(4), Sub(row) Assert.Equal(9, row.Split({"<td "}, StringSplitOptions.None).Length - 1))
         screen.Close()
     End Sub
 

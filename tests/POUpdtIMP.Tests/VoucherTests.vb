@@ -119,11 +119,15 @@ Public Class VoucherTests
     End Sub
 
     <Fact>
-    Sub CancelIsRefusedInAPostedPeriod()
+    Sub CancelIsRefusedInAPostedPeriodOnlyWhileItIsPosted()
         Dim screen As POUpdtIMP = OpenScreen(withVoucher:=True)
         Run(dsnCompStr, "update adsetup set postdate='" & Format(Today, "yyyy-MM-dd") & "'")
         Assert.Equal({"Cannot delete transactions in Posted Period"}, Answering(Sub() screen.cmdDel.PerformClick()))
         Assert.Equal("0", Scalar("select iscancel from glmast"))
+        ' Once the period is open again the refusal no longer holds.
+        Run(dsnCompStr, "update adsetup set postdate=''")
+        Assert.Equal({"Are You Sure, Cancel this document ?", "Document Deletion/Cancelled Seccessfully!"},
+                     Answering(Sub() screen.cmdDel.PerformClick(), Press("Yes"), Press("OK")))
         screen.Close()
     End Sub
 
