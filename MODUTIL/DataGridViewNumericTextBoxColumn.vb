@@ -16,15 +16,14 @@ Public Class DataGridViewNumericTextBoxColumn
         If mGrid IsNot Nothing Then AddHandler mGrid.EditingControlShowing, AddressOf Grid_EditingControlShowing
     End Sub
 
+    ' The grid shares one editing box among its text columns: the filter is on it only while the
+    ' cell being edited is one of this column's.
     Private Sub Grid_EditingControlShowing(ByVal sender As Object, ByVal e As DataGridViewEditingControlShowingEventArgs)
         RemoveHandler e.Control.KeyPress, AddressOf Editor_KeyPress
-        AddHandler e.Control.KeyPress, AddressOf Editor_KeyPress
+        If mGrid.CurrentCell.OwningColumn Is Me Then AddHandler e.Control.KeyPress, AddressOf Editor_KeyPress
     End Sub
 
-    ' The grid shares one editing box among its text columns: the filter acts only while the cell
-    ' being edited is one of this column's.
     Private Sub Editor_KeyPress(ByVal sender As Object, ByVal e As KeyPressEventArgs)
-        If mGrid Is Nothing OrElse mGrid.CurrentCell Is Nothing OrElse mGrid.CurrentCell.OwningColumn IsNot Me Then Exit Sub
         e.Handled = Not (Char.IsDigit(e.KeyChar) OrElse Char.IsControl(e.KeyChar) OrElse e.KeyChar = "-"c OrElse (AllowDecimal AndAlso e.KeyChar = "."c))
     End Sub
 
