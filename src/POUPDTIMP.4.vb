@@ -165,7 +165,7 @@ Partial Public Class POUpdtIMP
             ' Cells(1) is the locacode column only because Col9 is the second column added in
             ' SetupGridView; reordering those Columns.Add calls changes which cell gets the
             ' default store.
-            .Rows(Me.DataGridView1.Rows.Count - 1).Cells(1).Value = mlocacode_defa
+            .Rows(Me.DataGridView1.Rows.Count - 1).Cells(1).Value = CStr(mlocacode_defa)
         End With
         On Error GoTo 0
         DataGridView1.Focus()

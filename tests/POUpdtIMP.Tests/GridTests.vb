@@ -28,6 +28,8 @@ Public Class GridTests
         screen.BAdd1.PerformClick()
         Click(screen.DataGridView1, 2, "locacode")
         Assert.Equal("Invalid Code, please enter a valid one!", screen.txtMessage.Text)
+        Answering(Sub() Type(screen.DataGridView1, 2, "locacode", "?"), Pick("locacode", "2"))
+        Assert.Equal("2", Column(screen.DataGridView1, "locacode")(2))
         screen.Close()
     End Sub
 
