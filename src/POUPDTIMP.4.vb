@@ -41,9 +41,9 @@ Partial Public Class POUpdtIMP
     Private Sub cmdFind_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdFind.Click
         Dim ReturnValue As String = ""
         TabControl1.SelectedTab = TabPage1
-        ' CInt raises an exception on a blank or non-numeric branch code. The other queries on
-        ' this screen use Val, which yields 0 instead.
-        ReturnValue = HelpShow("vochno", Me.Name, vochtype.Text, "vochno", CInt(brancode.Text), "")
+        ' Val, as in the other queries on this screen, yields 0 for a blank or non-numeric
+        ' branch code.
+        ReturnValue = HelpShow("vochno", Me.Name, vochtype.Text, "vochno", Val(brancode.Text), "")
         ' Len of the trimmed text is used as a Boolean. An empty result, as from a cancelled
         ' lookup, leaves the current voucher in place.
         If Len(Trim(ReturnValue)) Then
@@ -125,9 +125,10 @@ Partial Public Class POUpdtIMP
 
     Private Sub corrcode_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles corrcode.LostFocus
         Dim RecordSet As DataTable
-        ' The description is cleared before the lookup, so a blank or unmatched code never shows
-        ' another account's name.
+        ' The description and VAT number are cleared before the lookup, so a blank or unmatched
+        ' code never shows another account's name or VAT number.
         corrdesc.Text = ""
+        vatno.Text = ""
         If Len(Trim(corrcode.Text)) Then
             ' Quotes are doubled so an apostrophe in the typed code stays inside the SQL literal.
             mQuery = "Select * from glaccts" & sYearTag & " where brancode=" & Val(brancode.Text) & " and acctcode='" & Replace(corrcode.Text, "'", "''") & "' "
@@ -158,9 +159,9 @@ Partial Public Class POUpdtIMP
         ' still takes focus.
         On Error Resume Next
         With DataGridView1
-            ' tranno is the row count before the add plus one, so a grid holding 3 rows gets a new
-            ' row numbered 4.
-            .Rows.Add(New Object() {Val(DataGridView1.Rows.Count.ToString) + 1})
+            ' tranno is the last row's number plus one, so a grid whose last row is numbered 3 gets
+            ' a new row numbered 4, even after a row above it was deleted.
+            .Rows.Add(New Object() {If(.Rows.Count = 0, 0, Val(.Rows(.Rows.Count - 1).Cells("tranno").Value)) + 1})
 
             ' Cells(1) is the locacode column only because Col9 is the second column added in
             ' SetupGridView; reordering those Columns.Add calls changes which cell gets the

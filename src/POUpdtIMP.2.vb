@@ -58,23 +58,23 @@ Partial Public Class POUpdtIMP
                 mQuery = "Update ictranaccts" & sYearTag & " set "
                 mQuery = mQuery & "iscancel=1 "
                 mQuery = mQuery & "Where vochtype='" & MySqlHelper.EscapeString(vochtype.Text) & "' and vochno='" & MySqlHelper.EscapeString(vochno.Text) & "' and brancode=" & Val(brancode.Text) & " "
-                ' This replaces the ictran result, so only the ictranaccts outcome decides whether
-                ' glmast is updated.
-                mErrMessage = DBFunctions.exec_sql(dsnCompType, dsnCompStr, mQuery)
+                ' Runs only when the ictran update succeeded, so an ictran error is kept and glmast
+                ' stays as it is.
+                If Len(Trim(mErrMessage)) <= 0 Then mErrMessage = DBFunctions.exec_sql(dsnCompType, dsnCompStr, mQuery)
 
                 If Len(Trim(mErrMessage)) <= 0 Then
 
                     mQuery = "Update glmast" & sYearTag & " set "
                     mQuery = mQuery & "iscancel=1,"
                     mQuery = mQuery & "cancuser='" & sUserId & "',"
-                    mQuery = mQuery & "cancdttm='" & Format(Now, "yyyy/MM/dd hh:mm") & "' "
+                    mQuery = mQuery & "cancdttm='" & Format(Now, "yyyy/MM/dd HH:mm") & "' "
                     mQuery = mQuery & "Where vochtype='" & MySqlHelper.EscapeString(vochtype.Text) & "' and vochno='" & MySqlHelper.EscapeString(vochno.Text) & "' and brancode=" & Val(brancode.Text) & " "
                     mErrMessage = DBFunctions.exec_sql(dsnCompType, dsnCompStr, mQuery)
 
                 End If
 
-                ' The ledger link is removed whether or not the updates above reported an error.
-                Call RemoveGLLink(brancode.Text, vochtype.Text, vochno.Text)
+                ' The ledger link is removed only when the updates above reported no error.
+                If Len(Trim(mErrMessage)) <= 0 Then Call RemoveGLLink(brancode.Text, vochtype.Text, vochno.Text)
 
                 If Len(Trim(mErrMessage)) > 0 Then
                     misErrors = misErrors + 1

@@ -49,7 +49,7 @@ Partial Public Class POUpdtIMP
             mQuery = "Insert Into glmast" & sYearTag & "(brancode,vochtype,vochno,iscancel,cancuser,cancdttm,entruser,entrdttm) "
             mQuery = mQuery & "Values(" & Val(brancode.Text) & ",'" & vochtype.Text & "',"
             mQuery = mQuery & "'" & vochno.Text & "',"
-            mQuery = mQuery & "0,'','','" & sUserId & "','" & Format(Now, "yyyy/MM/dd hh:mm") & "'"
+            mQuery = mQuery & "0,'','','" & sUserId & "','" & Format(Now, "yyyy/MM/dd HH:mm") & "'"
             mQuery = mQuery & ")"
             mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery)
             If Len(Trim(mErrMessage)) <= 0 Then
@@ -62,10 +62,10 @@ Partial Public Class POUpdtIMP
         If Len(Trim(mErrMessage)) <= 0 Then
             mQuery = "Update glmast" & sYearTag & " Set "
             mQuery = mQuery & "vochdate='" & Format(vochdate.Value, "yyyy/MM/dd").ToString & "',"
-            mQuery = mQuery & "corrcode='" & corrcode.Text & "',"
-            mQuery = mQuery & "corrdesc='" & corrdesc.Text & "',"
-            mQuery = mQuery & "prtyname='" & corrdesc.Text & "',"
-            mQuery = mQuery & "doccurrency='" & doccurrency.Text & "',"
+            mQuery = mQuery & "corrcode=@p0,"
+            mQuery = mQuery & "corrdesc=@p1,"
+            mQuery = mQuery & "prtyname=@p1,"
+            mQuery = mQuery & "doccurrency=@p2,"
             mQuery = mQuery & "exrate=" & IIf(Val(exrate.Text) <= 0, 1, Val(exrate.Text)) & ","
             mQuery = mQuery & "pono='" & Replace(pono.Text, "'", "") & "',"
             mQuery = mQuery & "lcno='" & Replace(lcno.Text, "'", "") & "',"
@@ -74,10 +74,10 @@ Partial Public Class POUpdtIMP
             mQuery = mQuery & "vatno='" & Trim(Replace(vatno.Text, "'", "")) & "',"
             mQuery = mQuery & "iscancel=0,cancuser='',cancdttm='',"
             mQuery = mQuery & "updtuser='" & sUserId & "',"
-            mQuery = mQuery & "updtdttm='" & Format(Now, "yyyy/MM/dd hh:mm") & "' "
+            mQuery = mQuery & "updtdttm='" & Format(Now, "yyyy/MM/dd HH:mm") & "' "
             mQuery = mQuery & "where vochtype='" & vochtype.Text & "' and vochno='" & vochno.Text & "' "
             mQuery = mQuery & "and brancode=" & Val(brancode.Text) & " "
-            mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery)
+            mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery, corrcode.Text, corrdesc.Text, doccurrency.Text)
             If Len(Trim(mErrMessage)) > 0 Then
                 MsgBox(mErrMessage & "_" & mQuery)
                 Exit Sub
@@ -96,6 +96,7 @@ Partial Public Class POUpdtIMP
         End If
 
         Dim strSQL As String = ""
+        Dim sqlValues As New List(Of Object)
 
         If Len(Trim(mErrMessage)) <= 0 Then
             mtranno = 0
@@ -111,7 +112,7 @@ Partial Public Class POUpdtIMP
 
                 If Len(Trim(DataGridView1.Rows(inx).Cells("itemcode").Value)) <> 0 Then
                     mtranno = Val(DataGridView1.Rows(inx).Cells("tranno").Value)
-                    strSQL = strSQL & "Insert Into ictran(brancode,vochtype,vochno,tranno,"
+                    strSQL = strSQL & "Insert Into ictran" & sYearTag & "(brancode,vochtype,vochno,tranno,"
                     strSQL = strSQL & "vochdate,locacode,itemcode,itemdesc,pkngunit,"
                     strSQL = strSQL & "qty,qtyc,qtyp,freeqty,rate,curramnt,exrate,amount,"
                     strSQL = strSQL & "discpct,discamnt,staxpct,staxamnt,othramnt,netamnt,amtbcomm2,"
@@ -138,7 +139,8 @@ Partial Public Class POUpdtIMP
                     If IsDBNull(DataGridView1.Rows(inx).Cells("itemdesc").Value) Then
                         strSQL = strSQL & "'',"
                     Else
-                        strSQL = strSQL & "'" & Trim(DataGridView1.Rows(inx).Cells("itemdesc").Value) & "',"
+                        strSQL = strSQL & "@p" & sqlValues.Count & ","
+                        sqlValues.Add(Trim(DataGridView1.Rows(inx).Cells("itemdesc").Value))
                     End If
 
                     If IsDBNull(DataGridView1.Rows(inx).Cells("pkngunit").Value) Then
@@ -223,10 +225,10 @@ nextitem:
             If Len(strSQL) > 0 Then
                 Dim strSQL2 As String
                 strSQL2 = ""
-                strSQL2 = exec_sql(dsnCompType, dsnCompStr, strSQL)
+                strSQL2 = exec_sql(dsnCompType, dsnCompStr, strSQL, sqlValues.ToArray())
 
                 If Len(Trim(strSQL2)) > 0 Then
-                    mQuery = "update ictran set iscancel=0 "
+                    mQuery = "update ictran" & sYearTag & " set iscancel=0 "
                     mQuery = mQuery & "Where brancode=" & Val(brancode.Text)
                     mQuery = mQuery & " and  vochtype='" & vochtype.Text & "' and "
                     mQuery = mQuery & "vochno='" & vochno.Text & "' "
@@ -265,6 +267,7 @@ nextitem:
         End If
 
         strSQL = ""
+        sqlValues.Clear()
         If Len(Trim(mErrMessage)) <= 0 Then
             mtranno = 0
             For inx = 0 To DataGridView2.Rows.Count - 1
@@ -277,7 +280,7 @@ nextitem:
                 End If
                 If Len(Trim(DataGridView2.Rows(inx).Cells("acctcode").Value)) <> 0 Then
                     mtranno = Val(DataGridView2.Rows(inx).Cells("tranno").Value)
-                    strSQL = strSQL & "Insert Into ictranaccts(brancode,vochtype,vochno,tranno,vochdate,"
+                    strSQL = strSQL & "Insert Into ictranaccts" & sYearTag & "(brancode,vochtype,vochno,tranno,vochdate,"
                     strSQL = strSQL & "acctcode,acctdesc,amount,"
                     strSQL = strSQL & "qty,rate,curramnt,exrate,discpct,discamnt,"
                     strSQL = strSQL & "staxpct,staxamnt,netamnt,"
@@ -289,7 +292,8 @@ nextitem:
                     strSQL = strSQL & mtranno & ","
                     strSQL = strSQL & "'" & Format(vochdate.Value, sDtQuery).ToString & "',"
                     strSQL = strSQL & "'" & DataGridView2.Rows(inx).Cells("acctcode").Value & "',"
-                    strSQL = strSQL & "'" & Trim(DataGridView2.Rows(inx).Cells("acctdesc").Value) & "',"
+                    strSQL = strSQL & "@p" & sqlValues.Count & ","
+                    sqlValues.Add(Trim(DataGridView2.Rows(inx).Cells("acctdesc").Value))
                     strSQL = strSQL & "" & Val(DataGridView2.Rows(inx).Cells("amount").Value) & ","
                     strSQL = strSQL & "0,0,0,0,"
                     strSQL = strSQL & "0,"
@@ -316,9 +320,9 @@ nextitem1:
             If Len(strSQL) > 0 Then
                 Dim strSQL2 As String
                 strSQL2 = ""
-                strSQL2 = exec_sql(dsnCompType, dsnCompStr, strSQL)
+                strSQL2 = exec_sql(dsnCompType, dsnCompStr, strSQL, sqlValues.ToArray())
                 If Len(Trim(strSQL2)) > 0 Then
-                    mQuery = "update ictranaccts set iscancel=0 "
+                    mQuery = "update ictranaccts" & sYearTag & " set iscancel=0 "
                     mQuery = mQuery & "Where brancode=" & Val(brancode.Text)
                     mQuery = mQuery & " and  vochtype='" & vochtype.Text & "' and "
                     mQuery = mQuery & "vochno='" & vochno.Text & "' "

@@ -28,12 +28,15 @@ Partial Public Class POUpdtIMP
             Else
                 Dim BDifference As Decimal
                 BDetailTotal = Val(tamount2.Text)
+                tamount.Text = 0
+                For BSlNo = 0 To DataGridView1.Rows.Count - 1
+                    tamount.Text = Val(tamount.Text) + Val(DataGridView1.Rows(BSlNo).Cells("AMOUNT").Value)
+                Next
                 For BSlNo = 0 To DataGridView1.Rows.Count - 1
                     BDifference = 0
                     ' Each item's share is its amount times extras total over items total, rounded
-                    ' to whole units. The items total is read from tamount as left by the previous
-                    ' refresh, because it is recomputed only further down. Example: extras 100 and
-                    ' items 100, 100, 100 give 33, 33, then 34.
+                    ' to whole units, with the items total summed just above. Example: extras 100
+                    ' and items 100, 100, 100 give 33, 33, then 34.
                     BDifference = Math.Round(Calc_Divide(Val(tamount2.Text), Val(tamount.Text)) * Val(DataGridView1.Rows(BSlNo).Cells("AMOUNT").Value), 0)
                     ' The last row takes whatever is left, so the shares always add up to the
                     ' extras total exactly and rounding leftovers land on that row.
@@ -76,9 +79,9 @@ Partial Public Class POUpdtIMP
     Private Sub BAdd2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BAdd2.Click
         On Error Resume Next
         With DataGridView2
-            ' The first column gets the next serial number. Users cannot add rows themselves,
-            ' because AllowUserToAddRows is False.
-            .Rows.Add(Val(DataGridView2.Rows.Count.ToString) + 1)
+            ' The first column gets the last row's serial number plus one. Users cannot add rows
+            ' themselves, because AllowUserToAddRows is False.
+            .Rows.Add(If(.Rows.Count = 0, 0, Val(.Rows(.Rows.Count - 1).Cells("tranno").Value)) + 1)
         End With
         On Error GoTo 0
         DataGridView2.Focus()

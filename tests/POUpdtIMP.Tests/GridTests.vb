@@ -176,6 +176,9 @@ Public Class GridTests
         Assert.Equal({"33", "33", "34"}, Column(screen.DataGridView1, "othramnt"))
         Assert.Equal({"133", "133", "134"}, Column(screen.DataGridView1, "netamnt"))
         Assert.Equal("400", screen.tnetamnt.Text)
+        ' A changed amount is spread by the new items total.
+        Type(screen.DataGridView1, 0, "qty", "3")
+        Assert.Equal({"60", "20", "20"}, Column(screen.DataGridView1, "othramnt"))
         screen.Close()
     End Sub
 

@@ -35,6 +35,9 @@ Public Class LookupTests
         Assert.Equal(Format(Today, "yyMM") & "0002", screen.vochno.Text)
         Assert.Equal("Supplier One", screen.corrdesc.Text)
         Assert.Equal({"TILE1", "BOX1"}, Column(screen.DataGridView1, "itemcode"))
+        ' A blank branch code still opens the lookup.
+        screen.brancode.Text = ""
+        Assert.Equal({"Lookup"}, Answering(Sub() screen.cmdFind.PerformClick()))
         screen.Close()
     End Sub
 

@@ -18,16 +18,32 @@ Public Class VoucherTests
     <Fact>
     Sub SaveNumbersWritesAndLinksANewVoucher()
         Dim screen As POUpdtIMP = OpenScreen()
+        ' Names and descriptions with an apostrophe in them are saved as they are.
+        Run(dsnCompStr, "update glaccts set acctdesc=concat(acctdesc, '''s'); update icitems set itemdesc=concat(itemdesc, '''s')")
         EnterVoucher(screen)
         Assert.Empty(Save(screen))
         Assert.Equal(FirstNumber, screen.vochno.Text)
         Assert.True(screen.cmdEdt.Enabled)
-        Assert.Equal("S001|Supplier One|3.750000", Rows("select corrcode, corrdesc, exrate from glmast")(0))
+        Assert.Equal("S001|Supplier One's|Supplier One's|3.750000", Rows("select corrcode, corrdesc, prtyname, exrate from glmast")(0))
         ' The rounding statements (SQL Server's isnull) ran: the line is whole and amtbcomm2 is set.
-        Assert.Equal("TILE1|750.0000|100.0000|850.0000|850.0000", Rows("select itemcode, amount, othramnt, netamnt, amtbcomm2 from ictran")(0))
-        Assert.Equal("5101|100.0000", Rows("select acctcode, amount from ictranaccts")(0))
+        Assert.Equal("TILE1|Floor Tile's|750.0000|100.0000|850.0000|850.0000", Rows("select itemcode, itemdesc, amount, othramnt, netamnt, amtbcomm2 from ictran")(0))
+        Assert.Equal("5101|Customs Duty's|100.0000", Rows("select acctcode, acctdesc, amount from ictranaccts")(0))
         Assert.Equal({"1301|850.0000|0.0000", "S001|0.0000|750.0000", "5101|0.0000|100.0000"},
                      Rows("select acctcode, dramount, cramount from gltran order by tranno"))
+        screen.Close()
+    End Sub
+
+    <Fact>
+    Sub AVoucherOfAnEarlierYearIsSavedInThatYearsTables()
+        Dim screen As POUpdtIMP = OpenScreen()
+        For Each table As String In {"glmast", "ictran", "ictranaccts", "gltran", "glaccts", "icloca", "icitems"}
+            Run(dsnCompStr, "create table " & table & "2025 like " & table & "; insert into " & table & "2025 select * from " & table)
+        Next
+        sYearTag = "2025"
+        EnterVoucher(screen)
+        Assert.Empty(Save(screen))
+        sYearTag = ""
+        Assert.Equal("0|1|1|3", Scalar("select concat((select count(*) from ictran), '|', (select count(*) from ictran2025), '|', (select count(*) from ictranaccts2025), '|', (select count(*) from gltran2025))"))
         screen.Close()
     End Sub
 
@@ -110,6 +126,11 @@ Public Class VoucherTests
         Dim screen As POUpdtIMP = OpenScreen()
         EnterVoucher(screen)
         Save(screen)
+        ' A cancel that the database refuses leaves the voucher and its ledger link as they were.
+        Run(dsnCompStr, "rename table ictran to ictran_away")
+        Assert.StartsWith("Deletion Failed", Answering(Sub() screen.cmdDel.PerformClick(), Press("Yes"), Press("OK"))(1))
+        Run(dsnCompStr, "rename table ictran_away to ictran")
+        Assert.Equal("0|0|3", Scalar("select concat(m.iscancel, '|', a.iscancel, '|', (select count(*) from gltran)) from glmast m, ictranaccts a"))
         Assert.Equal({"Are You Sure, Cancel this document ?", "Document Deletion/Cancelled Seccessfully!"},
                      Answering(Sub() screen.cmdDel.PerformClick(), Press("Yes"), Press("OK")))
         Assert.Equal("1|1|1", Scalar("select concat(m.iscancel, '|', t.iscancel, '|', a.iscancel) from glmast m, ictran t, ictranaccts a"))
