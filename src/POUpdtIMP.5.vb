@@ -19,9 +19,9 @@ Partial Public Class POUpdtIMP
 
         mQuery = "select a.*,b.locadesc,c.itemdesc,c.refitemcode,c.pkngunit "
 
-        mQuery &= "from ((ictran a "
-        mQuery &= "left join icloca b on b.brancode=a.brancode and b.locacode=a.locacode) "
-        mQuery &= "left join icitems c on c.itemcode=a.itemcode) "
+        mQuery &= "from ((ictran" & sYearTag & " a "
+        mQuery &= "left join icloca" & sYearTag & " b on b.brancode=a.brancode and b.locacode=a.locacode) "
+        mQuery &= "left join icitems" & sYearTag & " c on c.itemcode=a.itemcode) "
 
         ' Val turns non-numeric branch text into 0, so the value goes into the query unquoted.
         mQuery &= "where a.brancode=" & Val(brancode.Text) & " "

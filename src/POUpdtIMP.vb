@@ -160,7 +160,7 @@ Partial Public Class POUpdtIMP
             AddMode = VariantType.Empty
             If Not Len(Trim(vochno.Text)) = 0 Then
                 mQuery = "select a.* "
-                mQuery = mQuery & "from glmast a "
+                mQuery = mQuery & "from glmast" & sYearTag & " a "
                 ' Val turns a non-numeric branch into 0. Text values have their single quotes
                 ' doubled before being placed in the SQL string.
                 mQuery = mQuery & "where a.brancode=" & Val(brancode.Text) & " "
@@ -205,7 +205,7 @@ Partial Public Class POUpdtIMP
             Else
                 If Not Len(Trim(vochno.Text)) = 0 Then
                     mQuery = "select a.* "
-                    mQuery = mQuery & "from glmast a "
+                    mQuery = mQuery & "from glmast" & sYearTag & " a "
                     mQuery = mQuery & "where a.brancode=" & Val(brancode.Text) & " "
                     mQuery = mQuery & "and a.vochtype='" & Replace(Trim(vochtype.Text), "'", "''") & "' and a.vochno='" & Replace(Trim(vochno.Text), "'", "''") & "' "
                     mQuery = mQuery & "order by a.brancode,a.vochtype,a.vochno "

@@ -43,6 +43,9 @@ Public Class VoucherTests
         EnterVoucher(screen)
         Assert.Empty(Save(screen))
         sYearTag = ""
+        ' The saved voucher is read back from that year's tables.
+        Assert.Equal("Supplier One", screen.corrdesc.Text)
+        Assert.Equal({"TILE1"}, Column(screen.DataGridView1, "itemcode"))
         Assert.Equal("0|1|1|3", Scalar("select concat((select count(*) from ictran), '|', (select count(*) from ictran2025), '|', (select count(*) from ictranaccts2025), '|', (select count(*) from gltran2025))"))
         screen.Close()
     End Sub
