@@ -46,7 +46,7 @@ Partial Public Class POUpdtIMP
             iAns = MsgBox("Are You Sure, Cancel this document ?", MsgBoxStyle.YesNo, "Question")
             If iAns = MsgBoxResult.Yes Then
 
-                misErrors = 0
+                misErrors = VariantType.Empty
                 mErrMessage = ""
 
                 mQuery = "Update ictran" & sYearTag & " set "

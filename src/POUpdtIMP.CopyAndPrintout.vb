@@ -68,8 +68,8 @@ Partial Public Class POUpdtIMP
 
                 ' Both flags are cleared before InitReco so the new branch starts outside add mode
                 ' with no current record.
-                AddMode = Nothing
-                CurRec = Nothing
+                AddMode = VariantType.Empty
+                CurRec = VariantType.Empty
 
                 Call InitReco()
 
@@ -86,9 +86,9 @@ Partial Public Class POUpdtIMP
         Me.TabControl1.SelectedTab = TabPage1
         ' Runs only when no copy is already pending. A second click keeps the number, date and
         ' flags from the first.
-        If AddMode = Nothing Then
+        If AddMode = VariantType.Empty Then
             vochno.Text = "**NEW**"
-            CurRec = Nothing
+            CurRec = VariantType.Empty
             vochdate.Value = Now()
             ' Setting Null also disables cmdSwBranch until the flags are cleared again.
             AddMode = VariantType.Null

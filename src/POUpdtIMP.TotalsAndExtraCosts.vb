@@ -239,13 +239,13 @@ Partial Public Class POUpdtIMP
         If AddMode >= 1 Then
             ' A click passes the edit flag as false. Only the column of the current cell decides
             ' what is checked.
-            Datagridupdate2(e.RowIndex, 0, 0)
+            Datagridupdate2(e.RowIndex, False, False)
         End If
     End Sub
 
     Private Sub DataGridView2_CellEndEdit(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridView2.CellEndEdit
         If AddMode >= 1 Then
-            Datagridupdate2(e.RowIndex, 0, 1)
+            Datagridupdate2(e.RowIndex, False, True)
         End If
     End Sub
 
@@ -253,7 +253,7 @@ Partial Public Class POUpdtIMP
         If AddMode >= 1 Then
             Select Case e.KeyCode
                 ' F2 passes row 0 and the help flag. The lookup acts on the current cell and row.
-                Case Keys.F2 : Datagridupdate2(0, 1, 1)
+                Case Keys.F2 : Datagridupdate2(0, True, True)
             End Select
         End If
     End Sub
