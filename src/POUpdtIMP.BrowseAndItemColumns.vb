@@ -22,7 +22,6 @@ Partial Public Class POUpdtIMP
     ''' </summary>
     Dim CurRec As VariantType
     Dim AddMode As VariantType
-    Dim ActiInit As VariantType
     Dim AlowAdd, AlowEdt, AlowDel, AlowPrnt As Boolean
     Dim mCurrDate As Date
     Dim mQuery As String

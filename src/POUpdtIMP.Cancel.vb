@@ -19,7 +19,6 @@ Partial Public Class POUpdtIMP
 
             lDocDate = vochdate.Value
 
-            LastPostdate = ""
             misErrors = VariantType.Empty
 
             LastPostdate = DBFunctions.getitem(dsnCompType, dsnCompStr, "select max(postdate) as postdate from adsetup ")

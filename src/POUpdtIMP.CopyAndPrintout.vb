@@ -47,7 +47,6 @@ Partial Public Class POUpdtIMP
         ' Branch switching is blocked while AddMode is VariantType.Null, which happens after
         ' cmdCopy has started a new document.
         If AddMode <= 0 Then
-            strStr = ""
             strStr = HelpShow("brancode", Me.Name, brancode.Text, "brancode", Val(brancode.Text), "")
             ' A blank or all-space lookup result leaves the branch, the button text and the form
             ' state unchanged.
@@ -101,7 +100,6 @@ Partial Public Class POUpdtIMP
     ''' header, an item table ending in a subtotal row, and two signature lines.
     ''' </summary>
     Private Function ConvertToHtmlFile_with_Images() As String
-        Dim strHTMLFile As String = ""
         Dim builder As New StringBuilder()
         builder.Append("<html xmlns='http://www.w3.org/1999/xhtml'>")
         builder.Append("<head>")
@@ -159,15 +157,6 @@ Partial Public Class POUpdtIMP
         ' price, discount, net price and amount.
         builder.Append("<table width='100%' align='center' border='1px' cellpadding='5' cellspacing='0' ")
         builder.Append("style='border: solid 1px Silver; font-size: x-small;'>")
-        Dim FieldList As String
-        FieldList = ""
-        FieldList = "TRANNO,ITEMCODE,ITEMDESC,ITEMBRAND"
-
-        FieldList = UCase(FieldList)
-        Dim SortField As String
-        SortField = ""
-        SortField = "TRANNO"
-        SortField = UCase(SortField)
         builder.Append("<tr align='center' valign='top'>")
         builder.Append("<td align='center' valign='top' style='border: solid 1px blue;'>")
         builder.Append("<strong>")
@@ -323,9 +312,7 @@ Partial Public Class POUpdtIMP
         builder.Append("</body>")
         builder.Append("</html>")
 
-        strHTMLFile = builder.ToString()
-
-        Return (strHTMLFile)
+        Return builder.ToString()
 
     End Function
 

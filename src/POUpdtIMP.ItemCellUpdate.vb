@@ -24,7 +24,6 @@ Partial Public Class POUpdtIMP
             Dim mRem As Decimal
             Dim mQ As Decimal
             Dim mPkngunit As String
-            Dim mQ_calc As Decimal
             Dim mQ_ctn As Decimal
             Dim mQ_ctnInt As Integer
             Dim mQ_pcs As Integer
@@ -335,7 +334,6 @@ Partial Public Class POUpdtIMP
                         Exit Sub
                     End If
                     mPkngunit = Trim(DataGridView1.CurrentRow.Cells("pkngunit").Value)
-                    mQ = 0
                     mQ = Val(DataGridView1.CurrentRow.Cells("QTY").Value)
                     lConversion = 0
                     dblRw = 0
@@ -358,8 +356,6 @@ Partial Public Class POUpdtIMP
                     End If
                     mRem = 0
                     mQ_ctn = 0
-                    mQ_calc = 0
-                    dblRm = 0
                     ' dblRm is the quantity per single piece, wtpunit / packsize. Only the SQM
                     ' reverse conversion in the QTYC and QTYP branches uses it.
                     dblRm = calcDiv(dblRw, lConversion)
@@ -369,27 +365,23 @@ Partial Public Class POUpdtIMP
                     ' 0.
                     Select Case UCase(mPkngunit)
                         Case "SQM"
-                            mQ_calc = mQ
                             ' For SQM the quantity is divided by wtpunit to get cartons, and the
                             ' fraction times packsize gives pieces. With QTY 10, wtpunit 1.5 and
                             ' packsize 6: 10 / 1.5 = 6.667, so 6 cartons, and 0.667 * 6 = 4.002
                             ' pieces, which rounds to 4.
-                            mQ_ctn = Math.Round(calcDiv(mQ_calc, dblRw), 3)
+                            mQ_ctn = Math.Round(calcDiv(mQ, dblRw), 3)
                             mRem = mQ_ctn - Int(mQ_ctn)
                             mRem = Math.Round(mRem * lConversion, 3)
                             mQ_ctn = Int(mQ_ctn)
                         Case "PCS"
-                            mQ_calc = 0
                             mQ_ctn = 0
                             ' PCS and SET are never split into cartons. The whole quantity goes to
                             ' qtyp and qtyc is 0.
                             mRem = mQ
                         Case "SET"
-                            mQ_calc = 0
                             mQ_ctn = 0
                             mRem = mQ
                         Case "BOX"
-                            mQ_calc = 0
                             ' For BOX the quantity is divided by packsize. With QTY 25 and
                             ' packsize 12: 25 / 12 = 2.083, so 2 cartons, and 0.083 * 12 = 0.996
                             ' pieces, which CInt turns into 1.
@@ -411,7 +403,6 @@ Partial Public Class POUpdtIMP
                     DataGridView1.CurrentRow.Cells("netamnt").Value = Math.Round(Val(DataGridView1.CurrentRow.Cells("amount").Value) + Val(DataGridView1.CurrentRow.Cells("othramnt").Value), 2)
                 ElseIf UCase(DataGridView1.Columns(.CurrentCell.ColumnIndex).Name) = "QTYC" Then
                     mPkngunit = Trim(DataGridView1.CurrentRow.Cells("pkngunit").Value)
-                    mQ = 0
                     mQ = Val(DataGridView1.CurrentRow.Cells("QTY").Value)
                     Dim mQ_ctn2 As Decimal
                     Dim mQ_pcs2 As Decimal
@@ -439,8 +430,6 @@ Partial Public Class POUpdtIMP
                     End If
                     mRem = 0
                     mQ_ctn = 0
-                    mQ_calc = 0
-                    dblRm = 0
                     dblRm = calcDiv(dblRw, lConversion)
 
                     ' This rebuilds QTY from cartons and pieces. For an unknown unit mQ keeps the
@@ -472,7 +461,6 @@ Partial Public Class POUpdtIMP
                     ' This branch repeats the QTYC branch, so editing pieces rebuilds QTY exactly
                     ' as editing cartons does.
                     mPkngunit = Trim(DataGridView1.CurrentRow.Cells("pkngunit").Value)
-                    mQ = 0
                     mQ = Val(DataGridView1.CurrentRow.Cells("QTY").Value)
                     Dim mQ_ctn2 As Decimal
                     Dim mQ_pcs2 As Decimal
@@ -498,8 +486,6 @@ Partial Public Class POUpdtIMP
                     End If
                     mRem = 0
                     mQ_ctn = 0
-                    mQ_calc = 0
-                    dblRm = 0
                     dblRm = calcDiv(dblRw, lConversion)
 
                     Select Case UCase(mPkngunit)

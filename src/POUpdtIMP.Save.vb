@@ -6,31 +6,29 @@ Partial Public Class POUpdtIMP
         Dim inx As Integer
         Dim blnSuccess As Boolean
         misErrors = VariantType.Empty
-        Dim chkdate As Date
         If misErrors <= 0 And IsDBNull(vochdate.Value) Then
-            Dim dummy As VariantType = MsgBox("Date not properly entered!", MsgBoxStyle.OkOnly, "WARNING")
+            MsgBox("Date not properly entered!", MsgBoxStyle.OkOnly, "WARNING")
             misErrors = misErrors + 1
         End If
         If misErrors <= 0 And Val(tamount.Text) = 0 Then
-            Dim dummy As VariantType = MsgBox("Amount not exist, Document cannot be Saved!", MsgBoxStyle.OkOnly, "WARNING")
+            MsgBox("Amount not exist, Document cannot be Saved!", MsgBoxStyle.OkOnly, "WARNING")
             misErrors = misErrors + 1
         End If
         If misErrors <= 0 And DataGridView1.Rows.Count <= 0 Then
-            Dim dummy As VariantType = MsgBox("No Child Transactions exist, save will not process further", MsgBoxStyle.OkOnly, "WARNING")
+            MsgBox("No Child Transactions exist, save will not process further", MsgBoxStyle.OkOnly, "WARNING")
             misErrors = misErrors + 1
         End If
         If misErrors <= 0 And Len(Trim(corrcode.Text)) <= 0 Then
-            Dim dummy As VariantType = MsgBox("Invalid Party Code, Document cannot be Saved!", MsgBoxStyle.OkOnly, "WARNING")
+            MsgBox("Invalid Party Code, Document cannot be Saved!", MsgBoxStyle.OkOnly, "WARNING")
             misErrors = misErrors + 1
         End If
         If misErrors > 0 Then
             vochdate.Focus()
             Exit Sub
         End If
-        chkdate = vochdate.Value
         blnSuccess = ChckPerd(vochdate.Value)
         If Not blnSuccess Then
-            Dim dummy As VariantType = MsgBox("Invalid Date", MsgBoxStyle.OkOnly, "WARNING")
+            MsgBox("Invalid Date", MsgBoxStyle.OkOnly, "WARNING")
             misErrors = misErrors + 1
         End If
         If misErrors > 0 Then Exit Sub
@@ -61,7 +59,7 @@ Partial Public Class POUpdtIMP
         End If
         If Len(Trim(mErrMessage)) <= 0 Then
             mQuery = "Update glmast" & sYearTag & " Set "
-            mQuery = mQuery & "vochdate='" & Format(vochdate.Value, "yyyy/MM/dd").ToString & "',"
+            mQuery = mQuery & "vochdate='" & Format(vochdate.Value, "yyyy/MM/dd") & "',"
             mQuery = mQuery & "corrcode=@p0,"
             mQuery = mQuery & "corrdesc=@p1,"
             mQuery = mQuery & "prtyname=@p1,"
@@ -70,7 +68,7 @@ Partial Public Class POUpdtIMP
             mQuery = mQuery & "pono='" & Replace(pono.Text, "'", "") & "',"
             mQuery = mQuery & "lcno='" & Replace(lcno.Text, "'", "") & "',"
             mQuery = mQuery & "refno='" & Replace(refno.Text, "'", "") & "',"
-            mQuery = mQuery & "refdate='" & Format(vochdate.Value, "yyyy/MM/dd").ToString & "',"
+            mQuery = mQuery & "refdate='" & Format(vochdate.Value, "yyyy/MM/dd") & "',"
             mQuery = mQuery & "vatno='" & Trim(Replace(vatno.Text, "'", "")) & "',"
             mQuery = mQuery & "iscancel=0,cancuser='',cancdttm='',"
             mQuery = mQuery & "updtuser='" & sUserId & "',"
@@ -104,12 +102,6 @@ Partial Public Class POUpdtIMP
                 If IsDBNull(DataGridView1.Rows(inx).Cells("itemcode").Value) Then
                     GoTo nextitem
                 End If
-                Dim tamt As Double = 0
-
-                If Not IsDBNull(DataGridView1.Rows(inx).Cells("qty").Value) Then
-                    tamt = Math.Abs(Val(DataGridView1.Rows(inx).Cells("qty").Value))
-                End If
-
                 If Len(Trim(DataGridView1.Rows(inx).Cells("itemcode").Value)) <> 0 Then
                     mtranno = Val(DataGridView1.Rows(inx).Cells("tranno").Value)
                     strSQL = strSQL & "Insert Into ictran" & sYearTag & "(brancode,vochtype,vochno,tranno,"
@@ -123,7 +115,7 @@ Partial Public Class POUpdtIMP
                     strSQL = strSQL & "trantype,iscancel) "
                     strSQL = strSQL & "Values(" & Val(brancode.Text) & ",'" & vochtype.Text & "','" & vochno.Text & "',"
                     strSQL = strSQL & mtranno & ","
-                    strSQL = strSQL & "'" & Format(vochdate.Value, "yyyy-MM-dd").ToString & "',"
+                    strSQL = strSQL & "'" & Format(vochdate.Value, "yyyy-MM-dd") & "',"
 
                     If Val(DataGridView1.Rows(inx).Cells("locacode").Value) <= 0 Then
                         strSQL = strSQL & "0,"
@@ -223,11 +215,9 @@ nextitem:
 
         If Len(Trim(mErrMessage)) <= 0 Then
             If Len(strSQL) > 0 Then
-                Dim strSQL2 As String
-                strSQL2 = ""
-                strSQL2 = exec_sql(dsnCompType, dsnCompStr, strSQL, sqlValues.ToArray())
+                Dim strInsertError As String = exec_sql(dsnCompType, dsnCompStr, strSQL, sqlValues.ToArray())
 
-                If Len(Trim(strSQL2)) > 0 Then
+                If Len(Trim(strInsertError)) > 0 Then
                     mQuery = "update ictran" & sYearTag & " set iscancel=0 "
                     mQuery = mQuery & "Where brancode=" & Val(brancode.Text)
                     mQuery = mQuery & " and  vochtype='" & vochtype.Text & "' and "
@@ -237,7 +227,7 @@ nextitem:
                         MsgBox(mQuery & " - " & mErrMessage)
                         Exit Sub
                     Else
-                        MsgBox(strSQL2 & " - " & strSQL)
+                        MsgBox(strInsertError & " - " & strSQL)
                         Exit Sub
                     End If
                 End If
@@ -274,10 +264,6 @@ nextitem:
                 If IsDBNull(DataGridView2.Rows(inx).Cells("acctcode").Value) Then
                     GoTo nextitem1
                 End If
-                Dim tamt As Double = 0
-                If Not IsDBNull(DataGridView2.Rows(inx).Cells("amount").Value) Then
-                    tamt = Val(DataGridView2.Rows(inx).Cells("amount").Value)
-                End If
                 If Len(Trim(DataGridView2.Rows(inx).Cells("acctcode").Value)) <> 0 Then
                     mtranno = Val(DataGridView2.Rows(inx).Cells("tranno").Value)
                     strSQL = strSQL & "Insert Into ictranaccts" & sYearTag & "(brancode,vochtype,vochno,tranno,vochdate,"
@@ -290,7 +276,7 @@ nextitem:
                     strSQL = strSQL & "trantype,iscancel) "
                     strSQL = strSQL & "Values(" & Val(brancode.Text) & ",'" & vochtype.Text & "','" & vochno.Text & "',"
                     strSQL = strSQL & mtranno & ","
-                    strSQL = strSQL & "'" & Format(vochdate.Value, sDtQuery).ToString & "',"
+                    strSQL = strSQL & "'" & Format(vochdate.Value, sDtQuery) & "',"
                     strSQL = strSQL & "'" & DataGridView2.Rows(inx).Cells("acctcode").Value & "',"
                     strSQL = strSQL & "@p" & sqlValues.Count & ","
                     sqlValues.Add(Trim(DataGridView2.Rows(inx).Cells("acctdesc").Value))
@@ -318,10 +304,8 @@ nextitem1:
 
         If Len(Trim(mErrMessage)) <= 0 Then
             If Len(strSQL) > 0 Then
-                Dim strSQL2 As String
-                strSQL2 = ""
-                strSQL2 = exec_sql(dsnCompType, dsnCompStr, strSQL, sqlValues.ToArray())
-                If Len(Trim(strSQL2)) > 0 Then
+                Dim strInsertError As String = exec_sql(dsnCompType, dsnCompStr, strSQL, sqlValues.ToArray())
+                If Len(Trim(strInsertError)) > 0 Then
                     mQuery = "update ictranaccts" & sYearTag & " set iscancel=0 "
                     mQuery = mQuery & "Where brancode=" & Val(brancode.Text)
                     mQuery = mQuery & " and  vochtype='" & vochtype.Text & "' and "
@@ -331,7 +315,7 @@ nextitem1:
                         MsgBox(mQuery & " - " & mErrMessage)
                         Exit Sub
                     Else
-                        MsgBox(strSQL2 & " - " & strSQL)
+                        MsgBox(strInsertError & " - " & strSQL)
                         Exit Sub
                     End If
                 End If

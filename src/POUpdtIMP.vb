@@ -41,7 +41,7 @@ Partial Public Class POUpdtIMP
             Case Keys.Enter
                 ' The control type name is upper-cased on both sides, so "Checkbox" still matches
                 ' the CheckBox type.
-                Select Case ActiveControl.GetType.Name.Trim.ToString.ToUpper
+                Select Case ActiveControl.GetType.Name.Trim.ToUpper
                     Case "NumericUpDown".ToUpper
                         ' Enter on these input controls moves to the next control as Tab would.
                         ' Returning True stops the form from also handling the Enter key.
@@ -100,7 +100,6 @@ Partial Public Class POUpdtIMP
         ' AddMode and CurRec reuse VariantType values as flags: Empty is 0 and Null is 1. AddMode
         ' 0 means browsing and 1 means adding or editing. CurRec 1 means a voucher row was found.
         ' Every ">= 1", "> 0" and "< 1" test on these flags depends on those two numbers.
-        ActiInit = VariantType.Empty
         CurRec = VariantType.Empty
         AddMode = VariantType.Empty
         brancode.Text = sBranCode
@@ -200,7 +199,7 @@ Partial Public Class POUpdtIMP
             If CurRec <= 0 Then
                 If AddMode = VariantType.Null Then
                     vochno.Text = "**NEW**"
-                    vochdate.Value = Format(mCurrDate, sDTDefaultFMT).toString
+                    vochdate.Value = Format(mCurrDate, sDTDefaultFMT)
                 End If
             Else
                 If Not Len(Trim(vochno.Text)) = 0 Then
@@ -213,7 +212,7 @@ Partial Public Class POUpdtIMP
                     If dt.Rows.Count >= 1 Then
                         Me.isCancel.Visible = IIf(IsDBNull(dt.Rows(0).Item("iscancel")), False, IIf(dt.Rows(0).Item("iscancel") <= 0, False, True))
                         vochno.Text = IIf(IsDBNull(dt.Rows(0).Item("vochno")), "", dt.Rows(0).Item("vochno"))
-                        vochdate.Value = Format(dt.Rows(0).Item("vochdate"), sDTDefaultFMT).toString
+                        vochdate.Value = Format(dt.Rows(0).Item("vochdate"), sDTDefaultFMT)
                         corrcode.Text = IIf(IsDBNull(dt.Rows(0).Item("corrcode")), "", dt.Rows(0).Item("corrcode"))
                         refno.Text = IIf(IsDBNull(dt.Rows(0).Item("refno")), "", dt.Rows(0).Item("refno"))
                         If IsDBNull(dt.Rows(0).Item("lcno")) Then
