@@ -54,11 +54,11 @@ Partial Public Class POUpdtIMP
 
     Private Sub cmdPrev_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdPrev.Click
         Dim RecordSet As DataTable
-        Dim paramList As String = ""
+        Dim mVochno As String = ""
         Dim tdate As Date
         TabControl1.SelectedTab = TabPage1
         ' Previous is the largest vochno below the current one for the same voucher type and
-        ' branch. MAX over no matching rows still returns one row, with NULL, so paramList stays
+        ' branch. MAX over no matching rows still returns one row, with NULL, so mVochno stays
         ' empty and the screen does not move.
         mQuery = "select max(vochno) as vochno From glmast" & sYearTag & " Where vochtype='" & Replace(vochtype.Text, "'", "''") & "' and vochno<'" & Replace(vochno.Text, "'", "''") & "' and brancode=" & Val(brancode.Text) & " "
         ' When sReportLimitDays is nonzero, stepping skips vouchers dated before that many days
@@ -71,10 +71,10 @@ Partial Public Class POUpdtIMP
         RecordSet = getdata(dsnCompType, dsnCompStr, mQuery)
         If (RecordSet.Rows.Count <= 0) Then
         Else
-            paramList = IIf(IsDBNull(RecordSet.Rows(0)("vochno")), "", RecordSet.Rows(0)("vochno"))
+            mVochno = IIf(IsDBNull(RecordSet.Rows(0)("vochno")), "", RecordSet.Rows(0)("vochno"))
         End If
-        If Len(Trim(paramList)) <> 0 Then
-            vochno.Text = paramList
+        If Len(Trim(mVochno)) <> 0 Then
+            vochno.Text = mVochno
             AddMode = VariantType.Empty
             InitReco()
         End If
@@ -82,7 +82,7 @@ Partial Public Class POUpdtIMP
 
     Private Sub cmdNext_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdNext.Click
         Dim RecordSet As DataTable
-        Dim paramList As String = ""
+        Dim mVochno As String = ""
         Dim tdate As Date
         TabControl1.SelectedTab = TabPage1
         ' Next is the smallest vochno above the current one for the same voucher type and branch.
@@ -95,10 +95,10 @@ Partial Public Class POUpdtIMP
         RecordSet = getdata(dsnCompType, dsnCompStr, mQuery)
         If (RecordSet.Rows.Count <= 0) Then
         Else
-            paramList = IIf(IsDBNull(RecordSet.Rows(0)("vochno")), "", RecordSet.Rows(0)("vochno"))
+            mVochno = IIf(IsDBNull(RecordSet.Rows(0)("vochno")), "", RecordSet.Rows(0)("vochno"))
         End If
-        If Len(Trim(paramList)) <> 0 Then
-            vochno.Text = paramList
+        If Len(Trim(mVochno)) <> 0 Then
+            vochno.Text = mVochno
             AddMode = VariantType.Empty
             InitReco()
         End If

@@ -8,7 +8,7 @@ Partial Public Class POUpdtIMP
 
     ''' <summary>
     ''' The printout reads tranno, itemcode, itemdesc, itembrand, qty, rate, discpct and amount from
-    ''' this table, so it must be filled before ConvertToHtmlFile_with_Images runs.
+    ''' this table, so it must be filled before BuildPrintoutHtml runs.
     ''' </summary>
     Dim dtTable As DataTable
 
@@ -39,7 +39,7 @@ Partial Public Class POUpdtIMP
     End Sub
 
     Private Sub cmdSwBranch_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSwBranch.Click
-        Dim strStr As String
+        Dim strNewBranch As String
         Dim dTbl As DataTable
         Dim intBrncCode As Integer
         Dim strBrncName As String
@@ -47,11 +47,11 @@ Partial Public Class POUpdtIMP
         ' Branch switching is blocked while AddMode is VariantType.Null, which happens after
         ' cmdCopy has started a new document.
         If AddMode <= 0 Then
-            strStr = HelpShow("brancode", Me.Name, brancode.Text, "brancode", Val(brancode.Text), "")
+            strNewBranch = HelpShow("brancode", Me.Name, brancode.Text, "brancode", Val(brancode.Text), "")
             ' A blank or all-space lookup result leaves the branch, the button text and the form
             ' state unchanged.
-            If Len(Trim(strStr)) > 0 Then
-                brancode.Text = strStr
+            If Len(Trim(strNewBranch)) > 0 Then
+                brancode.Text = strNewBranch
                 intBrncCode = Val(brancode.Text)
                 strBrncName = ""
                 dTbl = GetADBranches(brancode.Text)
@@ -99,7 +99,7 @@ Partial Public Class POUpdtIMP
     ''' Builds the whole printout as one HTML string: company title, a two-line vendor/document
     ''' header, an item table ending in a subtotal row, and two signature lines.
     ''' </summary>
-    Private Function ConvertToHtmlFile_with_Images() As String
+    Private Function BuildPrintoutHtml() As String
         Dim builder As New StringBuilder()
         builder.Append("<html xmlns='http://www.w3.org/1999/xhtml'>")
         builder.Append("<head>")

@@ -10,13 +10,8 @@ Partial Public Class POUpdtIMP
         ' Work is done only while adding or editing, with an editable grid that has rows.
         ' Otherwise nothing on the row changes.
         If AddMode >= 1 And DataGridView1.ReadOnly = False And DataGridView1.RowCount > 0 Then
-            Dim dt2 As DataTable
-            Dim dt3 As DataTable
-            Dim dt7 As DataTable
-            Dim dt4 As DataTable
-            Dim dt5 As DataTable
-            Dim dt6 As DataTable
-            Dim dt1 As DataTable
+            Dim dtLoca As DataTable
+            Dim dtItem As DataTable
             Dim dblRw As Decimal
             Dim dblRm As Decimal
 
@@ -81,18 +76,18 @@ Partial Public Class POUpdtIMP
                     ' locacode is compared as a number through Val, so text that is not numeric is
                     ' looked up as 0.
                     mQuery = mQuery & "and locacode=" & Val(DataGridView1.CurrentRow.Cells("locacode").Value) & " "
-                    dt2 = getdata(dsnCompType, dsnCompStr, mQuery)
+                    dtLoca = getdata(dsnCompType, dsnCompStr, mQuery)
                     txtMessage.Text = " "
                     ' A blank code that matches nothing is accepted silently. Only a non-blank
                     ' code raises the message and beep.
-                    If dt2.Rows.Count <= 0 Then
+                    If dtLoca.Rows.Count <= 0 Then
                         If Len(Trim(DataGridView1.CurrentRow.Cells("locacode").Value)) > 0 Then
                             txtMessage.Text = "Invalid Code, please enter a valid one!"
                             .CurrentCell.Selected = True
                             Beep()
                         End If
                     Else
-                        If IsDBNull(dt2.Rows(0).Item("locacode")) Then
+                        If IsDBNull(dtLoca.Rows(0).Item("locacode")) Then
                             ' When the matched row has a null code, the message is suppressed on
                             ' the last grid row.
                             If Len(Trim(DataGridView1.CurrentRow.Cells("locacode").Value)) > 0 And M_RowIndex <> .Rows.Count - 1 Then
@@ -110,16 +105,16 @@ Partial Public Class POUpdtIMP
                     mQuery = mQuery & "where (iscancel is null or iscancel<=0) and brancode=" & Val(brancode.Text) & " "
                     mQuery = mQuery & "and (inactive is null or inactive<=0) "
                     mQuery = mQuery & "and locacode=" & Val(DataGridView1.CurrentRow.Cells("locacode").Value) & " "
-                    dt3 = getdata(dsnCompType, dsnCompStr, mQuery)
+                    dtLoca = getdata(dsnCompType, dsnCompStr, mQuery)
                     txtMessage.Text = " "
-                    If dt3.Rows.Count <= 0 Then
+                    If dtLoca.Rows.Count <= 0 Then
                         If Len(Trim(DataGridView1.CurrentRow.Cells("locacode").Value)) > 0 Then
                             txtMessage.Text = "Invalid Code, please enter a valid one!"
                             .CurrentCell.Selected = True
                             Beep()
                         End If
                     Else
-                        If IsDBNull(dt3.Rows(0).Item("locacode")) Then
+                        If IsDBNull(dtLoca.Rows(0).Item("locacode")) Then
                             If Len(Trim(DataGridView1.CurrentRow.Cells("locacode").Value)) > 0 And M_RowIndex <> .Rows.Count - 1 Then
                                 txtMessage.Text = "Invalid Code, please enter a valid one!"
                                 .CurrentCell.Selected = True
@@ -138,20 +133,20 @@ Partial Public Class POUpdtIMP
                     ' Single quotes are doubled so that the code can sit inside the quoted SQL
                     ' literal.
                     mQuery = mQuery & "and a.itemcode='" & Replace(DataGridView1.CurrentRow.Cells("itemcode").Value & "", "'", "''") & "' "
-                    dt4 = getdata(dsnCompType, dsnCompStr, mQuery)
+                    dtItem = getdata(dsnCompType, dsnCompStr, mQuery)
                     txtMessage.Text = " "
                     ' The description and reference code are cleared before the result is checked,
                     ' so a failed lookup never leaves the previous item's details on the row.
                     DataGridView1.CurrentRow.Cells("itemdesc").Value = " "
                     DataGridView1.CurrentRow.Cells("refitemcode").Value = ""
-                    If dt4.Rows.Count <= 0 Then
+                    If dtItem.Rows.Count <= 0 Then
                         If Len(Trim(DataGridView1.CurrentRow.Cells("itemcode").Value)) > 0 Then
                             txtMessage.Text = "Invalid Code, please enter a valid one!"
                             .CurrentCell.Selected = True
                             Beep()
                         End If
                     Else
-                        If IsDBNull(dt4.Rows(0).Item("itemcode")) Then
+                        If IsDBNull(dtItem.Rows(0).Item("itemcode")) Then
                             If Len(Trim(DataGridView1.CurrentRow.Cells("itemcode").Value)) > 0 And M_RowIndex <> .Rows.Count - 1 Then
                                 txtMessage.Text = "Invalid Code, please enter a valid one!"
                                 .CurrentCell.Selected = True
@@ -159,20 +154,20 @@ Partial Public Class POUpdtIMP
                             End If
                         Else
 
-                            DataGridView1.CurrentRow.Cells("itemdesc").Value = IIf(IsDBNull(dt4.Rows(0).Item("ItemDesc")) = True, "", dt4.Rows(0).Item("ItemDesc"))
+                            DataGridView1.CurrentRow.Cells("itemdesc").Value = IIf(IsDBNull(dtItem.Rows(0).Item("ItemDesc")) = True, "", dtItem.Rows(0).Item("ItemDesc"))
 
                             DataGridView1.CurrentRow.Cells("refitemcode").Value = ""
-                            If IsDBNull(dt4.Rows(0).Item("refitemcode")) = True Then
+                            If IsDBNull(dtItem.Rows(0).Item("refitemcode")) = True Then
                             Else
-                                DataGridView1.CurrentRow.Cells("refitemcode").Value = Trim(dt4.Rows(0).Item("refitemcode"))
+                                DataGridView1.CurrentRow.Cells("refitemcode").Value = Trim(dtItem.Rows(0).Item("refitemcode"))
                             End If
 
                             ' The row's packing unit is only replaced when the item has one.
                             ' Otherwise the unit already on the row stays and drives the QTY
                             ' conversion.
-                            If IsDBNull(dt4.Rows(0).Item("pkngunit")) = True Then
+                            If IsDBNull(dtItem.Rows(0).Item("pkngunit")) = True Then
                             Else
-                                DataGridView1.CurrentRow.Cells("pkngunit").Value = Trim(dt4.Rows(0).Item("pkngunit"))
+                                DataGridView1.CurrentRow.Cells("pkngunit").Value = Trim(dtItem.Rows(0).Item("pkngunit"))
                             End If
                         End If
                     End If
@@ -193,18 +188,18 @@ Partial Public Class POUpdtIMP
                     mQuery = mQuery & "where (a.iscancel is null or a.iscancel<=0) "
                     mQuery = mQuery & "and (a.inactive is null or a.inactive<=0) "
                     mQuery = mQuery & "and a.itemcode='" & Replace(DataGridView1.CurrentRow.Cells("itemcode").Value & "", "'", "''") & "' "
-                    dt5 = getdata(dsnCompType, dsnCompStr, mQuery)
+                    dtItem = getdata(dsnCompType, dsnCompStr, mQuery)
                     txtMessage.Text = " "
                     DataGridView1.CurrentRow.Cells("itemdesc").Value = " "
                     DataGridView1.CurrentRow.Cells("refitemcode").Value = ""
-                    If dt5.Rows.Count <= 0 Then
+                    If dtItem.Rows.Count <= 0 Then
                         If Len(Trim(DataGridView1.CurrentRow.Cells("itemcode").Value)) > 0 Then
                             txtMessage.Text = "Invalid Code, please enter a valid one!"
                             .CurrentCell.Selected = True
                             Beep()
                         End If
                     Else
-                        If IsDBNull(dt5.Rows(0).Item("itemcode")) Then
+                        If IsDBNull(dtItem.Rows(0).Item("itemcode")) Then
                             If Len(Trim(DataGridView1.CurrentRow.Cells("itemcode").Value)) > 0 And M_RowIndex <> .Rows.Count - 1 Then
                                 txtMessage.Text = "Invalid Code, please enter a valid one!"
                                 .CurrentCell.Selected = True
@@ -212,17 +207,17 @@ Partial Public Class POUpdtIMP
                             End If
                         Else
 
-                            DataGridView1.CurrentRow.Cells("itemdesc").Value = IIf(IsDBNull(dt5.Rows(0).Item("ItemDesc")) = True, "", dt5.Rows(0).Item("ItemDesc"))
+                            DataGridView1.CurrentRow.Cells("itemdesc").Value = IIf(IsDBNull(dtItem.Rows(0).Item("ItemDesc")) = True, "", dtItem.Rows(0).Item("ItemDesc"))
 
                             DataGridView1.CurrentRow.Cells("refitemcode").Value = ""
-                            If IsDBNull(dt5.Rows(0).Item("refitemcode")) = True Then
+                            If IsDBNull(dtItem.Rows(0).Item("refitemcode")) = True Then
                             Else
-                                DataGridView1.CurrentRow.Cells("refitemcode").Value = Trim(dt5.Rows(0).Item("refitemcode"))
+                                DataGridView1.CurrentRow.Cells("refitemcode").Value = Trim(dtItem.Rows(0).Item("refitemcode"))
                             End If
 
-                            If IsDBNull(dt5.Rows(0).Item("pkngunit")) = True Then
+                            If IsDBNull(dtItem.Rows(0).Item("pkngunit")) = True Then
                             Else
-                                DataGridView1.CurrentRow.Cells("pkngunit").Value = Trim(dt5.Rows(0).Item("pkngunit"))
+                                DataGridView1.CurrentRow.Cells("pkngunit").Value = Trim(dtItem.Rows(0).Item("pkngunit"))
                             End If
                         End If
                     End If
@@ -240,21 +235,21 @@ Partial Public Class POUpdtIMP
                     ' The lookup is by reference code. If several items share it, the first
                     ' returned row supplies itemcode, description and unit.
                     mQuery = mQuery & "and a.refitemcode='" & Replace(DataGridView1.CurrentRow.Cells("refitemcode").Value & "", "'", "''") & "' "
-                    dt6 = getdata(dsnCompType, dsnCompStr, mQuery)
+                    dtItem = getdata(dsnCompType, dsnCompStr, mQuery)
                     txtMessage.Text = " "
                     DataGridView1.CurrentRow.Cells("itemdesc").Value = " "
                     ' itemcode is cleared here so that a failed reference lookup cannot leave a
                     ' code that belongs to another item.
                     DataGridView1.CurrentRow.Cells("itemcode").Value = ""
 
-                    If dt6.Rows.Count <= 0 Then
+                    If dtItem.Rows.Count <= 0 Then
                         If Len(Trim(DataGridView1.CurrentRow.Cells("refitemcode").Value)) > 0 Then
                             txtMessage.Text = "Invalid Code, please enter a valid one!"
                             .CurrentCell.Selected = True
                             Beep()
                         End If
                     Else
-                        If IsDBNull(dt6.Rows(0).Item("refitemcode")) Then
+                        If IsDBNull(dtItem.Rows(0).Item("refitemcode")) Then
                             If Len(Trim(DataGridView1.CurrentRow.Cells("refitemcode").Value)) > 0 And M_RowIndex <> .Rows.Count - 1 Then
                                 txtMessage.Text = "Invalid Code, please enter a valid one!"
                                 .CurrentCell.Selected = True
@@ -262,17 +257,17 @@ Partial Public Class POUpdtIMP
                             End If
                         Else
 
-                            DataGridView1.CurrentRow.Cells("itemdesc").Value = IIf(IsDBNull(dt6.Rows(0).Item("ItemDesc")) = True, "", dt6.Rows(0).Item("ItemDesc"))
+                            DataGridView1.CurrentRow.Cells("itemdesc").Value = IIf(IsDBNull(dtItem.Rows(0).Item("ItemDesc")) = True, "", dtItem.Rows(0).Item("ItemDesc"))
 
                             DataGridView1.CurrentRow.Cells("itemcode").Value = ""
-                            If IsDBNull(dt6.Rows(0).Item("itemcode")) = True Then
+                            If IsDBNull(dtItem.Rows(0).Item("itemcode")) = True Then
                             Else
-                                DataGridView1.CurrentRow.Cells("itemcode").Value = Trim(dt6.Rows(0).Item("itemcode"))
+                                DataGridView1.CurrentRow.Cells("itemcode").Value = Trim(dtItem.Rows(0).Item("itemcode"))
                             End If
 
-                            If IsDBNull(dt6.Rows(0).Item("pkngunit")) = True Then
+                            If IsDBNull(dtItem.Rows(0).Item("pkngunit")) = True Then
                             Else
-                                DataGridView1.CurrentRow.Cells("pkngunit").Value = Trim(dt6.Rows(0).Item("pkngunit"))
+                                DataGridView1.CurrentRow.Cells("pkngunit").Value = Trim(dtItem.Rows(0).Item("pkngunit"))
                             End If
 
                         End If
@@ -287,18 +282,18 @@ Partial Public Class POUpdtIMP
                     mQuery = mQuery & "where (a.iscancel is null or a.iscancel<=0) "
                     mQuery = mQuery & "and (a.inactive is null or a.inactive<=0) "
                     mQuery = mQuery & "and a.refitemcode='" & Replace(DataGridView1.CurrentRow.Cells("refitemcode").Value & "", "'", "''") & "' "
-                    dt7 = getdata(dsnCompType, dsnCompStr, mQuery)
+                    dtItem = getdata(dsnCompType, dsnCompStr, mQuery)
                     txtMessage.Text = " "
                     DataGridView1.CurrentRow.Cells("itemdesc").Value = " "
                     DataGridView1.CurrentRow.Cells("itemcode").Value = ""
-                    If dt7.Rows.Count <= 0 Then
+                    If dtItem.Rows.Count <= 0 Then
                         If Len(Trim(DataGridView1.CurrentRow.Cells("refitemcode").Value)) > 0 Then
                             txtMessage.Text = "Invalid Code, please enter a valid one!"
                             .CurrentCell.Selected = True
                             Beep()
                         End If
                     Else
-                        If IsDBNull(dt7.Rows(0).Item("refitemcode")) Then
+                        If IsDBNull(dtItem.Rows(0).Item("refitemcode")) Then
                             If Len(Trim(DataGridView1.CurrentRow.Cells("refitemcode").Value)) > 0 And M_RowIndex <> .Rows.Count - 1 Then
                                 txtMessage.Text = "Invalid Code, please enter a valid one!"
                                 .CurrentCell.Selected = True
@@ -306,17 +301,17 @@ Partial Public Class POUpdtIMP
                             End If
                         Else
 
-                            DataGridView1.CurrentRow.Cells("itemdesc").Value = IIf(IsDBNull(dt7.Rows(0).Item("ItemDesc")) = True, "", dt7.Rows(0).Item("ItemDesc"))
+                            DataGridView1.CurrentRow.Cells("itemdesc").Value = IIf(IsDBNull(dtItem.Rows(0).Item("ItemDesc")) = True, "", dtItem.Rows(0).Item("ItemDesc"))
 
                             DataGridView1.CurrentRow.Cells("itemcode").Value = ""
-                            If IsDBNull(dt7.Rows(0).Item("itemcode")) = True Then
+                            If IsDBNull(dtItem.Rows(0).Item("itemcode")) = True Then
                             Else
-                                DataGridView1.CurrentRow.Cells("itemcode").Value = Trim(dt7.Rows(0).Item("itemcode"))
+                                DataGridView1.CurrentRow.Cells("itemcode").Value = Trim(dtItem.Rows(0).Item("itemcode"))
                             End If
 
-                            If IsDBNull(dt7.Rows(0).Item("pkngunit")) = True Then
+                            If IsDBNull(dtItem.Rows(0).Item("pkngunit")) = True Then
                             Else
-                                DataGridView1.CurrentRow.Cells("pkngunit").Value = Trim(dt7.Rows(0).Item("pkngunit"))
+                                DataGridView1.CurrentRow.Cells("pkngunit").Value = Trim(dtItem.Rows(0).Item("pkngunit"))
                             End If
 
                         End If
@@ -339,18 +334,18 @@ Partial Public Class POUpdtIMP
                     dblRw = 0
                     ' If the item is not found, or packsize or wtpunit is null, that value stays 0
                     ' and the conversion works with 0.
-                    dt1 = GetItems(Trim(DataGridView1.CurrentRow.Cells("itemcode").Value))
-                    If dt1.Rows.Count <= 0 Then
+                    dtItem = GetItems(Trim(DataGridView1.CurrentRow.Cells("itemcode").Value))
+                    If dtItem.Rows.Count <= 0 Then
                     Else
-                        If IsDBNull(dt1.Rows(0).Item("itemcode")) = True Then
+                        If IsDBNull(dtItem.Rows(0).Item("itemcode")) = True Then
                         Else
-                            If IsDBNull(dt1.Rows(0).Item("packsize")) = True Then
+                            If IsDBNull(dtItem.Rows(0).Item("packsize")) = True Then
                             Else
-                                lConversion = Val(dt1.Rows(0).Item("packsize"))
+                                lConversion = Val(dtItem.Rows(0).Item("packsize"))
                             End If
-                            If IsDBNull(dt1.Rows(0).Item("wtpunit")) = True Then
+                            If IsDBNull(dtItem.Rows(0).Item("wtpunit")) = True Then
                             Else
-                                dblRw = Val(dt1.Rows(0).Item("wtpunit"))
+                                dblRw = Val(dtItem.Rows(0).Item("wtpunit"))
                             End If
                         End If
                     End If
@@ -413,18 +408,18 @@ Partial Public Class POUpdtIMP
 
                     lConversion = 0
                     dblRw = 0
-                    dt1 = GetItems(Trim(DataGridView1.CurrentRow.Cells("itemcode").Value))
-                    If dt1.Rows.Count <= 0 Then
+                    dtItem = GetItems(Trim(DataGridView1.CurrentRow.Cells("itemcode").Value))
+                    If dtItem.Rows.Count <= 0 Then
                     Else
-                        If IsDBNull(dt1.Rows(0).Item("itemcode")) = True Then
+                        If IsDBNull(dtItem.Rows(0).Item("itemcode")) = True Then
                         Else
-                            If IsDBNull(dt1.Rows(0).Item("packsize")) = True Then
+                            If IsDBNull(dtItem.Rows(0).Item("packsize")) = True Then
                             Else
-                                lConversion = Val(dt1.Rows(0).Item("packsize"))
+                                lConversion = Val(dtItem.Rows(0).Item("packsize"))
                             End If
-                            If IsDBNull(dt1.Rows(0).Item("wtpunit")) = True Then
+                            If IsDBNull(dtItem.Rows(0).Item("wtpunit")) = True Then
                             Else
-                                dblRw = Val(dt1.Rows(0).Item("wtpunit"))
+                                dblRw = Val(dtItem.Rows(0).Item("wtpunit"))
                             End If
                         End If
                     End If
@@ -469,18 +464,18 @@ Partial Public Class POUpdtIMP
 
                     lConversion = 0
                     dblRw = 0
-                    dt1 = GetItems(Trim(DataGridView1.CurrentRow.Cells("itemcode").Value))
-                    If dt1.Rows.Count <= 0 Then
+                    dtItem = GetItems(Trim(DataGridView1.CurrentRow.Cells("itemcode").Value))
+                    If dtItem.Rows.Count <= 0 Then
                     Else
-                        If IsDBNull(dt1.Rows(0).Item("itemcode")) = True Then
+                        If IsDBNull(dtItem.Rows(0).Item("itemcode")) = True Then
                         Else
-                            If IsDBNull(dt1.Rows(0).Item("packsize")) = True Then
+                            If IsDBNull(dtItem.Rows(0).Item("packsize")) = True Then
                             Else
-                                lConversion = Val(dt1.Rows(0).Item("packsize"))
+                                lConversion = Val(dtItem.Rows(0).Item("packsize"))
                             End If
-                            If IsDBNull(dt1.Rows(0).Item("wtpunit")) = True Then
+                            If IsDBNull(dtItem.Rows(0).Item("wtpunit")) = True Then
                             Else
-                                dblRw = Val(dt1.Rows(0).Item("wtpunit"))
+                                dblRw = Val(dtItem.Rows(0).Item("wtpunit"))
                             End If
                         End If
                     End If

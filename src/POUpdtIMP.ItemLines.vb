@@ -33,39 +33,39 @@ Partial Public Class POUpdtIMP
         mQuery &= "order by a.brancode,a.vochtype,a.vochno,a.tranno "
 
 
-        Dim mydrow As DataTable
+        Dim dtitems As DataTable
 
-        mydrow = getdata(dsnCompType, dsnCompStr, mQuery)
+        dtitems = getdata(dsnCompType, dsnCompStr, mQuery)
 
         Dim mrctr As Integer
-        For mrctr = 0 To mydrow.Rows.Count - 1
+        For mrctr = 0 To dtitems.Rows.Count - 1
 
             ' Rows with no item code are skipped, but the serial uses the result index, so skipped
             ' rows leave gaps. For example, if the second row is skipped, the serials run 1, 3.
-            If Not IsDBNull(mydrow.Rows(mrctr)("itemcode")) Then
+            If Not IsDBNull(dtitems.Rows(mrctr)("itemcode")) Then
 
                 ' Values must stay in the same order as the columns set up by SetupGridView. A
                 ' missing text value shows as a space and a missing number as 0.
                 Dim pNew As String() =
                         {
                          mrctr + 1,
-                         IIf(IsDBNull(mydrow.Rows(mrctr)("locacode")), " ", mydrow.Rows(mrctr)("locacode")),
+                         IIf(IsDBNull(dtitems.Rows(mrctr)("locacode")), " ", dtitems.Rows(mrctr)("locacode")),
                          "",
-                         IIf(IsDBNull(mydrow.Rows(mrctr)("itemcode")), " ", mydrow.Rows(mrctr)("itemcode")),
+                         IIf(IsDBNull(dtitems.Rows(mrctr)("itemcode")), " ", dtitems.Rows(mrctr)("itemcode")),
                          "",
-                         IIf(IsDBNull(mydrow.Rows(mrctr)("refitemcode")), " ", mydrow.Rows(mrctr)("refitemcode")),
+                         IIf(IsDBNull(dtitems.Rows(mrctr)("refitemcode")), " ", dtitems.Rows(mrctr)("refitemcode")),
                          "",
-                         IIf(IsDBNull(mydrow.Rows(mrctr)("itemdesc")), " ", mydrow.Rows(mrctr)("itemdesc")),
-                         IIf(IsDBNull(mydrow.Rows(mrctr)("pkngunit")), " ", mydrow.Rows(mrctr)("pkngunit")),
-                         IIf(IsDBNull(mydrow.Rows(mrctr)("qty")), 0, mydrow.Rows(mrctr)("qty")),
-                         IIf(IsDBNull(mydrow.Rows(mrctr)("qtyc")), 0, mydrow.Rows(mrctr)("qtyc")),
-                         IIf(IsDBNull(mydrow.Rows(mrctr)("qtyp")), 0, mydrow.Rows(mrctr)("qtyp")),
-                         IIf(IsDBNull(mydrow.Rows(mrctr)("rate")), 0, mydrow.Rows(mrctr)("rate")),
-                         IIf(IsDBNull(mydrow.Rows(mrctr)("curramnt")), 0, mydrow.Rows(mrctr)("curramnt")),
-                         IIf(IsDBNull(mydrow.Rows(mrctr)("exrate")), 0, mydrow.Rows(mrctr)("exrate")),
-                         IIf(IsDBNull(mydrow.Rows(mrctr)("amount")), 0, mydrow.Rows(mrctr)("amount")),
-                         IIf(IsDBNull(mydrow.Rows(mrctr)("othramnt")), 0, mydrow.Rows(mrctr)("othramnt")),
-                         IIf(IsDBNull(mydrow.Rows(mrctr)("netamnt")), 0, mydrow.Rows(mrctr)("netamnt"))
+                         IIf(IsDBNull(dtitems.Rows(mrctr)("itemdesc")), " ", dtitems.Rows(mrctr)("itemdesc")),
+                         IIf(IsDBNull(dtitems.Rows(mrctr)("pkngunit")), " ", dtitems.Rows(mrctr)("pkngunit")),
+                         IIf(IsDBNull(dtitems.Rows(mrctr)("qty")), 0, dtitems.Rows(mrctr)("qty")),
+                         IIf(IsDBNull(dtitems.Rows(mrctr)("qtyc")), 0, dtitems.Rows(mrctr)("qtyc")),
+                         IIf(IsDBNull(dtitems.Rows(mrctr)("qtyp")), 0, dtitems.Rows(mrctr)("qtyp")),
+                         IIf(IsDBNull(dtitems.Rows(mrctr)("rate")), 0, dtitems.Rows(mrctr)("rate")),
+                         IIf(IsDBNull(dtitems.Rows(mrctr)("curramnt")), 0, dtitems.Rows(mrctr)("curramnt")),
+                         IIf(IsDBNull(dtitems.Rows(mrctr)("exrate")), 0, dtitems.Rows(mrctr)("exrate")),
+                         IIf(IsDBNull(dtitems.Rows(mrctr)("amount")), 0, dtitems.Rows(mrctr)("amount")),
+                         IIf(IsDBNull(dtitems.Rows(mrctr)("othramnt")), 0, dtitems.Rows(mrctr)("othramnt")),
+                         IIf(IsDBNull(dtitems.Rows(mrctr)("netamnt")), 0, dtitems.Rows(mrctr)("netamnt"))
                         }
 
                 DataGridView1.Rows.Add(pNew)

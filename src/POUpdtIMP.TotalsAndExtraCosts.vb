@@ -19,7 +19,7 @@ Partial Public Class POUpdtIMP
         ' Extra costs are spread over the items only when AddMode is 1 or more. Otherwise the item
         ' grid keeps the OTHRAMNT values it already holds and only the totals below are recounted.
         If AddMode >= 1 Then
-            Dim BDetailTotal As Double
+            Dim BExtraLeft As Double
             ' With no extra cost lines, or only zero amounts, every item's extra share is cleared.
             If Val(tamount2.Text) = 0 Then
                 For BSlNo = 0 To DataGridView1.Rows.Count - 1
@@ -27,7 +27,7 @@ Partial Public Class POUpdtIMP
                 Next
             Else
                 Dim BDifference As Decimal
-                BDetailTotal = Val(tamount2.Text)
+                BExtraLeft = Val(tamount2.Text)
                 tamount.Text = 0
                 For BSlNo = 0 To DataGridView1.Rows.Count - 1
                     tamount.Text = Val(tamount.Text) + Val(DataGridView1.Rows(BSlNo).Cells("AMOUNT").Value)
@@ -41,17 +41,17 @@ Partial Public Class POUpdtIMP
                     ' The last row takes whatever is left, so the shares always add up to the
                     ' extras total exactly and rounding leftovers land on that row.
                     If BSlNo = DataGridView1.Rows.Count - 1 Then
-                        BDifference = BDetailTotal
+                        BDifference = BExtraLeft
                     Else
                         ' A share is capped at what is still left. Once the remainder reaches
                         ' zero, later rows before the last get zero.
-                        If BDifference > BDetailTotal Then
-                            BDifference = BDetailTotal
+                        If BDifference > BExtraLeft Then
+                            BDifference = BExtraLeft
                         End If
                     End If
-                    ' BDetailTotal starts at the extras total and counts down as shares are handed
+                    ' BExtraLeft starts at the extras total and counts down as shares are handed
                     ' out.
-                    BDetailTotal = BDetailTotal - BDifference
+                    BExtraLeft = BExtraLeft - BDifference
                     DataGridView1.Rows(BSlNo).Cells("OTHRAMNT").Value = BDifference
                     DataGridView1.Rows(BSlNo).Cells("NETAMNT").Value = Val(DataGridView1.Rows(BSlNo).Cells("AMOUNT").Value) + Val(DataGridView1.Rows(BSlNo).Cells("OTHRAMNT").Value)
                 Next
@@ -442,20 +442,20 @@ Partial Public Class POUpdtIMP
         Me.Cursor = Cursors.Default
 
         Dim shwhtmlFrm As ShowHTMLRpt
-        Dim htmlpath As String = ""
-        htmlpath = ConvertToHtmlFile_with_Images()
+        Dim htmlText As String = ""
+        htmlText = BuildPrintoutHtml()
 
         Me.Cursor = Cursors.Default
 
         shwhtmlFrm = New ShowHTMLRpt
         With shwhtmlFrm
             ' The returned string is loaded as the browser's document text, not opened as a file.
-            .WebBrowser1.DocumentText = htmlpath
+            .WebBrowser1.DocumentText = htmlText
             .ShowDialog()
         End With
     End Sub
 
-    Private Sub POUpdtPUR_Resize(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub POUpdtIMP_Resize(ByVal sender As Object, ByVal e As System.EventArgs)
     End Sub
 
     Private Sub cmdext_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdExt.Click

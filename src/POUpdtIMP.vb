@@ -77,7 +77,7 @@ Partial Public Class POUpdtIMP
         Return mbSetFocus
     End Function
 
-    Private Sub POUpdtPUR_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub POUpdtIMP_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim FileVersion As Object
         Dim sVersion As String = ""
         Dim strFileName As String = Me.GetType.Assembly.GetName.Name

@@ -10,7 +10,7 @@ Public Class ReportTests
                                                                                End Sub))
         Assert.NotNull(report.WebBrowser1)
         ' Mono's WebBrowser keeps nothing it is given: the printout is read from the screen.
-        Dim html As String = GetType(POUpdtIMP).GetMethod("ConvertToHtmlFile_with_Images", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(screen, Nothing)
+        Dim html As String = GetType(POUpdtIMP).GetMethod("BuildPrintoutHtml", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(screen, Nothing)
         For Each part As String In {"Demo Trading Co.", "S001", "Supplier One", "IMP - " & FirstNumber, "TILE1", "Floor Tile", "BOX1", "Sub Total : </td><td align='right' valign='top' style='border: solid 1px blue;'>1650<"}
             Assert.Contains(part, html)
         Next
