@@ -369,7 +369,7 @@ Partial Public Class POUpdtIMP
         End If
     End Sub
 
-    Private Sub CompanyProfileToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CompanyProfileToolStripMenuItem.Click
+    Private Sub ExportToExcelToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ExportToExcelToolStripMenuItem.Click
         ' Only the item grid is exported. An empty grid stops here before any dialog appears.
         If DataGridView1.Rows.Count <= 0 Then
             MsgBox("No Data Exist to Export!")

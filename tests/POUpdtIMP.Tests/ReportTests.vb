@@ -25,7 +25,7 @@ Public Class ReportTests
         Dim screen As POUpdtIMP = OpenScreen(withVoucher:=True)
         Dim fileName As String = IO.Path.Combine(IO.Path.GetTempPath(), "POUpdtIMP-export.xls")
         IO.File.Delete(fileName)
-        Assert.Equal({"Save As"}, Answering(Sub() screen.CompanyProfileToolStripMenuItem.PerformClick(), SaveAs(fileName)))
+        Assert.Equal({"Save As"}, Answering(Sub() screen.ExportToExcelToolStripMenuItem.PerformClick(), SaveAs(fileName)))
         Dim lines As String() = IO.File.ReadAllLines(fileName)
         Assert.Equal(3, lines.Length)
         Assert.StartsWith("#.,Store,>,ItemCode,>,Ref ItemCode,>,Description,Unit,Qty,Box,Pcs,@Rate", lines(0))
@@ -37,7 +37,7 @@ Public Class ReportTests
     <Fact>
     Sub ExportOfAnEmptyGridSaysSo()
         Dim screen As POUpdtIMP = OpenScreen()
-        Assert.Equal({"No Data Exist to Export!"}, Answering(Sub() screen.CompanyProfileToolStripMenuItem.PerformClick()))
+        Assert.Equal({"No Data Exist to Export!"}, Answering(Sub() screen.ExportToExcelToolStripMenuItem.PerformClick()))
         screen.Close()
     End Sub
 
