@@ -7,11 +7,6 @@ Public Module UTILModule
         Return dividend / divisor
     End Function
 
-    ''' <summary>The same as calcDiv.</summary>
-    Public Function Calc_Divide(ByVal dividend As Double, ByVal divisor As Double) As Double
-        Return calcDiv(dividend, divisor)
-    End Function
-
     ''' <summary>
     ''' False when the date is on or before the last posted date (max of adsetup.postdate, compared
     ''' in the sDtQuery layout); True otherwise, and when no period is posted.

@@ -199,7 +199,7 @@ Partial Public Class POUpdtIMP
                     strSQL = strSQL & "1,"
                     strSQL = strSQL & "1,"
                     strSQL = strSQL & "" & Math.Abs(Val(DataGridView1.Rows(inx).Cells("qty").Value)) & ","
-                    strSQL = strSQL & "" & Math.Round(Calc_Divide(Val(DataGridView1.Rows(inx).Cells("netamnt").Value), Math.Abs(Val(DataGridView1.Rows(inx).Cells("qty").Value))), 4) & ","
+                    strSQL = strSQL & "" & Math.Round(calcDiv(Val(DataGridView1.Rows(inx).Cells("netamnt").Value), Math.Abs(Val(DataGridView1.Rows(inx).Cells("qty").Value))), 4) & ","
                     strSQL = strSQL & "" & Val(DataGridView1.Rows(inx).Cells("netamnt").Value) & ","
                     strSQL = strSQL & "'D',1,"
                     strSQL = strSQL & "" & Math.Abs(Val(DataGridView1.Rows(inx).Cells("qty").Value)) & ","

@@ -37,7 +37,7 @@ Partial Public Class POUpdtIMP
                     ' Each item's share is its amount times extras total over items total, rounded
                     ' to whole units, with the items total summed just above. Example: extras 100
                     ' and items 100, 100, 100 give 33, 33, then 34.
-                    BDifference = Math.Round(Calc_Divide(Val(tamount2.Text), Val(tamount.Text)) * Val(DataGridView1.Rows(BSlNo).Cells("AMOUNT").Value), 0)
+                    BDifference = Math.Round(calcDiv(Val(tamount2.Text), Val(tamount.Text)) * Val(DataGridView1.Rows(BSlNo).Cells("AMOUNT").Value), 0)
                     ' The last row takes whatever is left, so the shares always add up to the
                     ' extras total exactly and rounding leftovers land on that row.
                     If BSlNo = DataGridView1.Rows.Count - 1 Then
