@@ -13,7 +13,6 @@ Imports iTextSharp.text
 Imports iTextSharp.text.html
 
 Partial Public Class POUpdtIMP
-    Inherits System.Windows.Forms.Form
 
     ''' <summary>
     ''' Both flags are compared as numbers. VariantType.Empty is 0, which puts the screen in its

@@ -1,7 +1,6 @@
 Imports MySql.Data
 Imports MySql.Data.MySqlClient
 Partial Public Class POUpdtIMP
-    Inherits System.Windows.Forms.Form
 
     Dim misErrors As VariantType
     Private mErrMessage As String

@@ -1,5 +1,4 @@
 Partial Class POUpdtIMP
-    Inherits System.Windows.Forms.Form
 
     Friend WithEvents lblLine As System.Windows.Forms.Label
     Friend WithEvents StatusStrip1 As System.Windows.Forms.StatusStrip

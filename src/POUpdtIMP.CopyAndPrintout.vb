@@ -4,7 +4,6 @@ Imports System.Text
 Imports System.Object
 
 Partial Public Class POUpdtIMP
-    Inherits System.Windows.Forms.Form
 
     ''' <summary>
     ''' The printout reads tranno, itemcode, itemdesc, itembrand, qty, rate, discpct and amount from

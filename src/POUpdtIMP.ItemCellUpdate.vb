@@ -1,6 +1,5 @@
 Imports System.Data
 Partial Public Class POUpdtIMP
-    Inherits System.Windows.Forms.Form
     ''' <summary>
     ''' This handles an edit or help key on the current grid cell. It acts only on the column that
     ''' holds the current cell: it looks up or validates codes, fills item details, converts between

@@ -4,7 +4,6 @@ Imports ICServices
 Imports System.Windows.Forms.DataGridView
 
 Partial Public Class POUpdtIMP
-    Inherits System.Windows.Forms.Form
 
 #Region "Private"
 

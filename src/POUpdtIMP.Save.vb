@@ -1,5 +1,4 @@
 Partial Public Class POUpdtIMP
-    Inherits System.Windows.Forms.Form
 
     Private Sub cmdsav_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdSav.Click
         Call Recalc_Exrate()

@@ -1,5 +1,4 @@
 Partial Public Class POUpdtIMP
-    Inherits System.Windows.Forms.Form
 
     Dim mtranno As Integer
 

@@ -5,7 +5,6 @@ Imports System.IO
 Imports MySql.Data.MySqlClient
 
 Partial Public Class POUpdtIMP
-    Inherits System.Windows.Forms.Form
 
     Friend WithEvents cmdCopy As System.Windows.Forms.ToolStripButton
     Friend WithEvents ToolStripSeparator9 As System.Windows.Forms.ToolStripSeparator
